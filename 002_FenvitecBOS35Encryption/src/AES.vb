@@ -1,0 +1,58 @@
+Imports System.IO
+Imports System.Text
+Imports System.Security.Cryptography
+Public Class AES
+
+    Private Key As RijndaelManaged
+
+    Private Function TruncateHash(ByVal key As String, ByVal length As Integer) As Byte()
+        Dim sha1 As New SHA1CryptoServiceProvider
+
+        Dim KeyBytes() As Byte = Encoding.Unicode.GetBytes(key)
+        Dim hash() As Byte = sha1.ComputeHash(KeyBytes)
+
+        ReDim Preserve hash(length - 1)
+        Return hash
+    End Function
+
+    Sub New(ByVal Key As String)
+
+        Me.Key = New RijndaelManaged()
+        Me.Key.Key = TruncateHash(Key, Me.Key.KeySize \ 8)
+        Me.Key.IV = TruncateHash("", Me.Key.BlockSize \ 8)
+
+    End Sub
+
+    Public Function Encrypt(ByVal PlainText As String) As String
+
+        Try
+            Dim plaintextBytes() As Byte = Encoding.Unicode.GetBytes(PlainText)
+
+            Dim ms As New MemoryStream()
+            Dim encStream As New CryptoStream(ms, Key.CreateEncryptor(), CryptoStreamMode.Write)
+            encStream.Write(plaintextBytes, 0, plaintextBytes.Length)
+            encStream.FlushFinalBlock()
+
+            Return Convert.ToBase64String(ms.ToArray)
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    Public Function Decrypt(ByVal EncryptedText As String) As String
+
+        Try
+            Dim plaintextBytes() As Byte = Convert.FromBase64String(EncryptedText)
+
+            Dim ms As New MemoryStream()
+            Dim encStream As New CryptoStream(ms, Key.CreateDecryptor(), CryptoStreamMode.Write)
+
+            encStream.Write(plaintextBytes, 0, plaintextBytes.Length)
+            encStream.FlushFinalBlock()
+
+            Return Encoding.Unicode.GetString(ms.ToArray)
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+End Class
