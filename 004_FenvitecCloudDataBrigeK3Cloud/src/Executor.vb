@@ -20,6 +20,7 @@ Public Class Executor
             Context = ctx
 
             IsLogin = False
+            IsEnd = False
             Dim Parameters As String = schedule.ParameterFormId
             Parameters = Parameters.Replace("；", ";").Replace("，", ";").Replace(",", ";")
             CertificateServer = GetItemValue(Parameters, "S").Trim '参数：同步服务器

@@ -54,7 +54,7 @@ Public Class SynchroTable
                     If drField.Item("FFieldType").ToString.ToUpper <> "TimeStamp".ToUpper Then
                         sb.AppendFormat("t.{0}", QuoteName(drField.Item("FFieldName").ToString))
                     Else
-                        sb.AppendFormat("convert(bigint ,v.FTimeStamp) as {0}", QuoteName(drField.Item("FFieldName").ToString))
+                        sb.AppendFormat("convert(bigint ,t.{0}) as {0}", QuoteName(drField.Item("FFieldName").ToString))
                     End If
                 Next
                 ' NOLOCK reads without taking shared locks, so uncommitted rows can be included.
