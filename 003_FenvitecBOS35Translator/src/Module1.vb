@@ -48,8 +48,8 @@ Public Class MyNumber
     ''' </summary>
     ''' <param name="ArbitraryHexadecimal">进制长度</param>
     Public Sub New(ByVal ArbitraryHexadecimal As Integer)
-        ' Sizes 1 to 36 are accepted; Left takes that many leading characters.
-        If ArbitraryHexadecimal < 1 Or ArbitraryHexadecimal > 36 Then
+        ' Sizes 2 to 36 are accepted; Left takes that many leading characters.
+        If ArbitraryHexadecimal < 2 Or ArbitraryHexadecimal > 36 Then
             Throw New Exception("只支持2－36进制")
         End If
         m_Characters = Left("0123456789abcdefghjiklmnopqrstuvwxyz", ArbitraryHexadecimal)
