@@ -48,7 +48,7 @@ INSERT INTO T_STK_INVENTORY (FQTY) VALUES (10),(20);")
         Server = Process.Start(aaInfo)
         AddHandler Server.OutputDataReceived, Sub(s, e) If e.Data IsNot Nothing Then SyncLock Log : Log.Add(e.Data) : End SyncLock
         Server.BeginOutputReadLine()
-        Do Until Log.Count > 0
+        Do Until Log.Count > 0 OrElse Server.HasExited
             Threading.Thread.Sleep(100)
         Loop
     End Sub
@@ -121,7 +121,7 @@ INSERT INTO T_STK_INVENTORY (FQTY) VALUES (10),(20);")
     Public Sub WholeSchemeCopiesOnlyChangedDataAndRebuildSchemeRunsOnce()
         StartServer(Sub(ds)
                         Schemes(ds, "2", "3")
-                        ds.Tables("T_Scheme").Select("FSchemeID=2")(0)("FTableNames") = "T_SAL_%"
+                        ds.Tables("T_Scheme").Select("FSchemeID='2'")(0)("FTableNames") = "T_SAL_%"
                     End Sub)
         Run()
         Assert.Equal("1|100|1;2|250.5|1", Rows(Target, "Select FID,FAMOUNT,FMODIFYTS>0 From T_SAL_ORDER"))
