@@ -83,7 +83,8 @@ Public Class MyZip
 
                         Dim finfoarray() As String = finfostr.Split("|"c)
                         If finfoarray.Length = 4 Then
-                            Dim filename As String = finfoarray(0)
+                            ' 只取名称中的文件名部分，文件总写在目标文件夹内
+                            Dim filename As String = Path.GetFileName(finfoarray(0).Replace("\"c, Path.DirectorySeparatorChar))
                             ReDim Preserve data(last_idx - 1)
                             Dim decFileName As String = di.FullName
                             If Right(decFileName, 1) <> "\" Then
@@ -148,6 +149,7 @@ Public Class MyZip
                 Dim obj As Object
                 Using ms As New MemoryStream(idata)
                     Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                    bf.Binder = New DataSetBinder
                     obj = bf.Deserialize(ms)
                     ms.Close()
                 End Using
@@ -176,5 +178,20 @@ Public Class MyZip
             Throw
         End Try
     End Function
+
+    ' 还原时只认 DataSet 二进制序列化里出现的类型：System.Data 的类型和下列类型，其他类型拒绝
+    Private Class DataSetBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Private Shared ReadOnly AllowedTypes() As Type = {GetType(Version), GetType(Guid), GetType(DateTimeOffset),
+            GetType(System.Collections.ArrayList), GetType(System.Collections.BitArray), GetType(System.Collections.Hashtable)}
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = GetType(DataSet).Assembly.GetType(typeName)
+            If t Is Nothing Then t = AllowedTypes.FirstOrDefault(Function(a) a.FullName = typeName)
+            If t Is Nothing Then Throw New System.Runtime.Serialization.SerializationException(String.Format("不允许还原类型：{0}", typeName))
+            Return t
+        End Function
+    End Class
 
 End Class

@@ -38,6 +38,14 @@ Public Class CompressorTests
             Assert.Equal(aaTime, File.GetLastWriteTime(aaBack))
 
             Assert.False(MyZip.FileDepress(Path.Combine(aaDir, "无.gz"), aaOut))
+
+            '包内文件名带上级目录时，文件仍解压到目标文件夹内
+            Dim aaInfo As String = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(String.Format("..\外面.txt|{0}|{0}|{0}", aaTime)))
+            Dim aaData() As Byte = Text.Encoding.UTF8.GetBytes("内容").Concat({CByte(0)}).Concat(Text.Encoding.UTF8.GetBytes(aaInfo)).ToArray()
+            File.WriteAllBytes(aaGz, MyZip.ByteCompress(aaData))
+            Assert.True(MyZip.FileDepress(aaGz, aaOut))
+            Assert.Equal("内容", File.ReadAllText(Path.Combine(aaOut, "外面.txt")))
+            Assert.False(File.Exists(Path.Combine(aaDir, "外面.txt")))
             Assert.False(MyZip.FileDepress(aaGz, Path.Combine(aaDir, "无")))
         Finally
             Directory.Delete(aaDir, True)
@@ -59,6 +67,10 @@ Public Class CompressorTests
         Assert.Equal(1, aaT.Rows(0)("FID"))
         Assert.Equal("甲", aaT.Rows(0)("FName"))
         Assert.Equal(DBNull.Value, aaT.Rows(1)("FName"))
+
+        '还原时拒绝 DataSet 之外的类型
+        ds.ExtendedProperties("来源") = New Uri("http://example.com/")
+        Assert.ThrowsAny(Of Runtime.Serialization.SerializationException)(Function() MyZip.DataSetDepress(MyZip.DataSetCompress(ds)))
 
         Assert.Equal("", MyZip.DataSetCompress(Nothing))
         Assert.Null(MyZip.DataSetDepress(""))
