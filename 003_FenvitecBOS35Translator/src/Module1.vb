@@ -143,11 +143,13 @@ Public Class Character
         Dim c As Char
         Dim a As Integer
         Dim i As Integer
-        ' Single-byte Asc values are at most 255, so only split codes reach four digits. Example:
+        ' Single-byte Asc values are at most 255, so four-digit codes and codes above 255 are split
+        ' codes (areas 1 to 9 give three digits, e.g. 312 is area 3, position 12). Codes 101 to 255
+        ' of areas 1 and 2 can't be told from single-byte values and stay single-byte. Example:
         ' 1601 gives Chr((16 + 160) * 256 + (1 + 160)) = Chr(&HB0A1).
-        If n.ToString().Length = 4 Then '2字节
-            a = Val(Left(CStr(n), 2))
-            i = Val(Right(CStr(n), 2))
+        If n.ToString().Length = 4 Or n > 255 Then '2字节
+            a = n \ 100
+            i = n Mod 100
             c = Chr((a + 160) * 256 + (i + 160))
         Else
             c = Chr(n)
@@ -236,8 +238,7 @@ Public Class Image
                 ms.Write(b, 0, b.Length)
                 '转化为图片流
                 Dim bm As New System.Drawing.Bitmap(ms)
-
-                ms.Close()
+                ' ms 不关闭：Bitmap 在其整个生存期内都要读取该流
 
                 Return bm
             End If
@@ -275,8 +276,7 @@ Public Class Image
                 ' the source format.
                 If file.Exists Then file.Delete()
                 bm.Save(FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
-
-                ms.Close()
+                ' ms 不关闭：返回的 Bitmap 在其整个生存期内都要读取该流
 
                 Return bm
             End If
@@ -305,9 +305,10 @@ Friend Module mdlFun
             If xmlData.Replace(" ", "").Length = 0 Then Throw New Exception("参数不能为空！")
             If InStr(xmlData, "<?xml ") = 0 Then xmlData = "<?xml version=""1.0"" encoding=""utf-8"" ?>" & xmlData
             ' The prepended declaration is 39 characters, so a "?" (63) at position 40 is dropped
-            ' and the text resumes at 41. Input that already has a declaration but is under 40
-            ' characters makes Asc throw on the empty Mid result.
-            If (Asc(Mid(xmlData, 40, 1)) = 63) Then
+            ' and the text resumes at 41. Asc also gives 63 for a character outside the ANSI code
+            ' page, such as the byte-order mark that Dataset_Xml writes there. Input shorter than
+            ' 40 characters is left as it is.
+            If xmlData.Length >= 40 AndAlso Asc(Mid(xmlData, 40, 1)) = 63 Then
                 xmlData = "<?xml version=""1.0"" encoding=""utf-8"" ?>" & Mid(xmlData, 41)
             End If
             ' A line break goes between every "><" pair, including inside text values.

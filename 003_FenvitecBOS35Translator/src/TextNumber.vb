@@ -42,6 +42,7 @@ Public Class TextNumber
 	Public Function ToNumber(ByVal s As String) As Int64
 		Dim functionReturnValue As Int64 = 0
 		Dim index As Integer, tempC As Int64
+		Dim power As Int64 = 1
 		Dim xc As String
 
 		Try
@@ -52,7 +53,9 @@ Public Class TextNumber
 				xc = Mid(s, index, 1)
 				' Binary comparison keeps "a" (10) and "A" (62) as distinct digits.
 				tempC = InStr(1, SystemString, xc, CompareMethod.Binary) - 1
-				functionReturnValue = functionReturnValue + tempC * (mNumberSystem ^ (index - 1))
+				' Int64 arithmetic keeps every digit; power is mNumberSystem ^ (index - 1).
+				functionReturnValue = functionReturnValue + tempC * power
+				If index < s.Length Then power = power * mNumberSystem
 			Next
             Return functionReturnValue
 		Catch ex As Exception
@@ -80,7 +83,7 @@ Public Class TextNumber
             Do
                 tempI = n Mod mNumberSystem
                 tempS.Append(SystemArray(tempI).ToString)
-                n = System.Math.Floor(n / mNumberSystem)
+                n = n \ mNumberSystem
             Loop Until n = 0
 
             ToString = StrReverse(tempS.ToString)

@@ -25,6 +25,9 @@ Public Class TranslatorTests
             Dim c As New Character
             Assert.Equal(1601, c.ToCode("啊"c))
             Assert.Equal("啊"c, c.ToChar(1601))
+            '1 到 9 区的区位码只有三位
+            Assert.Equal(312, c.ToCode("，"c))
+            Assert.Equal("，"c, c.ToChar(312))
             Assert.Equal(65, c.ToCode("A"c))
             Assert.Equal("A"c, c.ToChar(65))
         Finally
