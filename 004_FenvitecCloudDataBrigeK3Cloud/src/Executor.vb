@@ -47,7 +47,7 @@ Public Class Executor
                 '前n方案，串行运行，处理集群服务器之间的表锁等同步锁问题
                 For i As Integer = 1 To ThreadsCount
                     If i <= aaTable.Rows.Count Then
-                        Dim aaRow As DataRow = aaTable.Rows(i - 1)
+                        Dim aaRow As DataRow = aaView(0).Row
                         aaRow.BeginEdit()
                         aaRow.Item("FIsExecuted") = True
                         aaRow.EndEdit()

@@ -174,12 +174,13 @@ Public Class SynchroScheme
             ' The type code is returned as text, so TableExists_TimeStampField compares it with
             ' the string '189'.
             sql.AppendLine(",Convert(nvarchar(50),c.xUserType) as FFieldType")
-            ' For the four listed type codes the byte length is halved, so 100 becomes 50. Other
-            ' types report their precision when it is nonzero, otherwise their length.
+            ' For the three double-byte type codes the byte length is halved, so 100 becomes 50.
+            ' Numeric (108) reports its precision. Other types report their precision when it is
+            ' nonzero, otherwise their length.
             sql.AppendLine(",Case c.xusertype When 239 Then c.[length]/2")
             sql.AppendLine("                  When 99  Then c.[length]/2")
             sql.AppendLine("                  When 231 Then c.[length]/2")
-            sql.AppendLine("                  When 108 Then c.[length]/2")
+            sql.AppendLine("                  When 108 Then c.xprec")
             sql.AppendLine("                  Else Case c.xprec When 0 Then c.[length] Else c.xprec End")
             sql.AppendLine("End as FLength--长度")
             sql.AppendLine(",Isnull(c.[Scale],0) as FScale--精度")

@@ -11,7 +11,7 @@ Public Class SynchroTable
     Private ReadOnly RowTagFieldName As String
     Private ReadOnly RowTagFieldType As String
     Private ReadOnly TimeStampFieldName As String
-    Private ReadOnly SynchroType As Integer '0不同步，1全量同步，2自动增量同步
+    Private ReadOnly SynchroType As Integer '1增量同步，2全量同步，3全部重建
     Private ReadOnly PageSize As Integer
     Private LastTimeStamp As Long
     Private MaxTimeStamp As Long
@@ -100,6 +100,9 @@ Public Class SynchroTable
     End Sub
     '自动增量同步单据
     Public Sub SynchroDataByAdd()
+        ' A new name each run keeps concurrent runs apart. Hyphens are removed so the name
+        ' works as an unquoted identifier.
+        Dim TMPTempTable As String = "TMP_" & Guid.NewGuid.ToString.Replace("-", "")
         Try
             Dim sw As New Stopwatch
             sw.Start()
@@ -114,9 +117,6 @@ Public Class SynchroTable
             Else
                 Me.DeleteData() '检查并删除数据
             End If
-            ' A new name each run keeps concurrent runs apart. Hyphens are removed so the name
-            ' works as an unquoted identifier.
-            Dim TMPTempTable As String = "TMP_" & Guid.NewGuid.ToString.Replace("-", "")
             Me.WriteRowTagToTempTable(TMPTempTable) '将来源表需要同步的关键数据写入临时表
             Dim strSelectCount As String = "/*dialect*/ Select Count(*) as FCount,Convert(bigint,Max(FTimeStamp)) as FMaxTimeStamp From {0}" 'mssql,kingbase
             Dim dsCount As DataSet = Executor.ExecuteDataSet(String.Format(strSelectCount, TMPTempTable))
@@ -162,6 +162,8 @@ Public Class SynchroTable
             sw.Stop()
             WriteLog(msg3, 3)
         Catch ex As Exception
+            '出错时同样删除临时表
+            Executor.Execute(String.Format("/*dialect*/ IF Exists(Select id from sysObjects Where name='{0}' and Type='U') Drop Table {0}", TMPTempTable))
             Throw
         End Try
     End Sub
@@ -361,6 +363,7 @@ Public Class SynchroTable
                         ' rows.
                         strSelect = strSelect.Replace(TempTable, strTempTable)
                         dsData = Executor.ExecuteDataSet(strSelect)
+                        Executor.Execute(String.Format("/*dialect*/ IF Exists(Select id from sysObjects Where name='{0}' and Type='U') Drop Table {0}", strTempTable))
                         If dsData.Tables(0).Rows.Count > 0 Then
                             DataSessionID = Guid.NewGuid.ToString
                             Me.SendByteData(DataSessionID, dsData)
@@ -419,8 +422,8 @@ Public Class SynchroTable
                 Dim ZipRate As Single = Math.Round(ZipLength2 / ZipLength1, 4)
                 ' Sends the compressed bytes in blocks of SendDataSize, with the remainder in the
                 ' last block. For example, 250 bytes with a block size of 100 go out as 100, 100
-                ' and 50.
-                Dim intNum As Integer = Math.Floor(buf.Count / SendDataSize)
+                ' and 50, and 200 bytes as 100 and 100.
+                Dim intNum As Integer = Math.Ceiling(buf.Count / SendDataSize) - 1
                 For i As Integer = 0 To intNum
                     Dim strBlockSize As Integer = SendDataSize
                     If i = intNum Then
@@ -592,12 +595,12 @@ Public Class SynchroTable
             sb.AppendFormat("IF Not Exists(Select id from sysObjects Where name='SynchroDatabase_TableRowTag_{0}') ", FieldType).AppendLine()
             sb.AppendFormat("Create Table SynchroDatabase_TableRowTag_{0}(", FieldType)
             sb.AppendLine("[FTableName] [nvarchar](300) NOT NULL,")
-            ' String and binary types get a length of 900, and decimal-like types get (28,9). Any
+            ' String and binary types get a length of 900, and numeric and decimal get (28,9). Any
             ' other type is used without a size.
             Select Case FieldType.ToUpper
                 Case "nchar".ToUpper, "varbinary".ToUpper, "nvarchar".ToUpper, "binary".ToUpper, "char".ToUpper, "varchar".ToUpper
                     sb.AppendFormat("[{0}] [{1}]({2}) {3}", "FFieldName", FieldType, 900, "Not Null").AppendLine()
-                Case "money".ToUpper, "float".ToUpper, "numeric".ToUpper, "real".ToUpper, "decimal".ToUpper, "smallmoney".ToUpper
+                Case "numeric".ToUpper, "decimal".ToUpper
                     sb.AppendFormat("[{0}] [{1}]({2},{3}) {4}", "FFieldName", FieldType, 28, 9, "Not Null").AppendLine()
                 Case Else
                     sb.AppendFormat("[{0}] [{1}] {2}", "FFieldName", FieldType, "Not Null").AppendLine()

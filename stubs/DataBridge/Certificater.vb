@@ -127,7 +127,8 @@ Public Class Certificater
             Select Case SqlTypeName(f("FFieldType").ToString)
                 Case "tinyint", "smallint", "int", "bigint", "bit", "timestamp" : target = "INTEGER"
                 Case "real", "float" : target = "REAL"
-                Case "decimal", "numeric", "money", "smallmoney" : target = "NUMERIC"
+                Case "decimal", "numeric" : target = String.Format("NUMERIC({0},{1})", f("FLength"), f("FScale"))
+                Case "money", "smallmoney" : target = "NUMERIC"
                 Case "binary", "varbinary", "image" : target = "BLOB"
                 Case Else : target = "TEXT"
             End Select

@@ -24,7 +24,7 @@ CREATE TABLE T_BD_STOCK (FNUMBER nvarchar(20), FNAME nvarchar(50));
 INSERT INTO T_BD_STOCK VALUES ('S1','原料仓'),('S2','成品仓');
 CREATE TABLE T_BD_MATERIAL_L (FID int);
 CREATE TABLE T_BD_DEPT (FID int);
-CREATE TABLE T_SAL_ORDER (FID int NOT NULL PRIMARY KEY, FAMOUNT decimal(18,2), FMODIFYTS timestamp);
+CREATE TABLE T_SAL_ORDER (FID int NOT NULL PRIMARY KEY, FAMOUNT numeric(18,2), FMODIFYTS timestamp);
 INSERT INTO T_SAL_ORDER (FID, FAMOUNT) VALUES (1,100),(2,250.5);
 CREATE TABLE T_SAL_UNIT (FNAME nvarchar(20));
 INSERT INTO T_SAL_UNIT VALUES ('个');
@@ -77,6 +77,33 @@ INSERT INTO T_STK_INVENTORY (FQTY) VALUES (10),(20);")
         End Using
     End Sub
 
+    '数据压缩后恰为一个发送块（1 MB）的表：同 SendByteData 序列化、压缩整表数据，二分查找二进制列的长度
+    Private Sub TableOfOneBlock(table As String)
+        Sql(Source, String.Format("CREATE TABLE {0} (FID int NOT NULL PRIMARY KEY, FDATA image); INSERT INTO {0} VALUES (1, x'')", table))
+        Dim aaBytes(1048575) As Byte
+        Call New Random(7).NextBytes(aaBytes)
+        Dim aaSize As Func(Of Integer, Integer) =
+            Function(n)
+                Using aaConn As New SqliteConnection("Data Source=" & Source), aaCommand As New SqliteCommand("UPDATE " & table & " SET FDATA=@p", aaConn)
+                    aaConn.Open()
+                    aaCommand.Parameters.AddWithValue("@p", aaBytes.Take(n).ToArray())
+                    aaCommand.ExecuteNonQuery()
+                End Using
+                Dim ds As DataSet = Kingdee.BOS.App.Data.DBUtils.ExecuteDataSet(New Kingdee.BOS.Context With {.DatabaseFile = Source}, "/*dialect*/ Select t.[FID],t.[FDATA] From " & table & " as t WITH(NOLOCK)")
+                ds.RemotingFormat = SerializationFormat.Binary
+                Using ms As New MemoryStream
+                    Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(ms, ds)
+                    Return Fenvitec.BOS35.Compressor.MyZip.ByteCompress(ms.ToArray).Length
+                End Using
+            End Function
+        Dim aaLow As Integer = 1040000, aaHigh As Integer = aaBytes.Length
+        Do While aaLow < aaHigh
+            Dim aaMiddle As Integer = (aaLow + aaHigh) \ 2
+            If aaSize(aaMiddle) < 1048576 Then aaLow = aaMiddle + 1 Else aaHigh = aaMiddle
+        Loop
+        Assert.Equal(1048576, aaSize(aaLow))
+    End Sub
+
     Private Shared Function Rows(file As String, query As String) As String
         Dim aaRows As New List(Of String)
         Using aaConn As New SqliteConnection("Data Source=" & file), aaCommand As New SqliteCommand(query, aaConn)
@@ -115,6 +142,8 @@ INSERT INTO T_STK_INVENTORY (FQTY) VALUES (10),(20);")
         Assert.Equal("S1|1;S2|2;S3|3", Rows(Target, "Select FNUMBER,FSynchroID From T_BD_STOCK Order By 2"))
         Assert.Equal(1, Logged("表[T_BD_MATERIAL]删除了[1]条数据"))
         Assert.Equal(2, Logged("正常退出同步项目"))
+        '临时表（含行数校正的）用后删除
+        Assert.Equal("", Rows(Source, "Select name From sqlite_master Where name Like 'TMP%'"))
     End Sub
 
     <Fact>
@@ -123,8 +152,12 @@ INSERT INTO T_STK_INVENTORY (FQTY) VALUES (10),(20);")
                         Schemes(ds, "2", "3")
                         ds.Tables("T_Scheme").Select("FSchemeID='2'")(0)("FTableNames") = "T_SAL_%"
                     End Sub)
+        TableOfOneBlock("T_SAL_BLOB")
         Run()
         Assert.Equal("1|100|1;2|250.5|1", Rows(Target, "Select FID,FAMOUNT,FMODIFYTS>0 From T_SAL_ORDER"))
+        'numeric 的长度取精度
+        Assert.Equal("NUMERIC(18,2)", Rows(Target, "Select type From pragma_table_info('T_SAL_ORDER') Where name='FAMOUNT'"))
+        Assert.Equal(Rows(Source, "Select FID,length(FDATA) From T_SAL_BLOB"), Rows(Target, "Select FID,length(FDATA) From T_SAL_BLOB"))
         Assert.Equal("个", Rows(Target, "Select * From T_SAL_UNIT"))
         Assert.Equal("1|10;2|20", Rows(Target, "Select FID,FQTY From T_STK_INVENTORY"))
 
