@@ -10,14 +10,12 @@ Public Class Numeral
     ''' </summary>
     Function ToNumeral(ByVal S As String) As Long
         Dim N As Long
-        Dim E As Long = 1
         Dim L As Long
-        Dim I As Long = Len(S)
 
-        For L = E To I
+        For L = 1 To Len(S)
             ' Subtracting 96 from Asc of the lowercased letter maps a..z to 1..26. The leftmost
             ' letter gets weight 26^(length-1).
-            N = N + (Asc(LCase(Mid(S, L, 1))) - 97 + 1) * 26 ^ (Len(S) - L + 1 - 1) + IIf(L = Len(S), 0, 0)
+            N = N + (Asc(LCase(Mid(S, L, 1))) - 96) * 26 ^ (Len(S) - L)
         Next L
 
         ToNumeral = N
@@ -40,7 +38,7 @@ Public Class Numeral
             ' ModC yields 1..26 instead of 0..25, so an exact multiple of 26 ends in "Z" rather
             ' than needing a zero digit.
             M = ModC(N, 26)
-            ToText = UCase(Chr(M + 97 - 1))
+            ToText = UCase(Chr(M + 96))
             ' IntC takes one off an exact quotient to balance the "Z" just emitted. Example: 52
             ' gives "Z", then 52/26 = 2 becomes 1, giving "AZ" (26 + 26 = 52).
             M = IntC(N, 26)
@@ -56,8 +54,6 @@ Public Class Numeral
     ''' Remainder in the range 1..B instead of 0..B-1.
     ''' </summary>
     Private Function ModC(ByVal A As Long, ByVal B As Long)
-        A = Int(A)
-        B = Int(B)
         ModC = A Mod B
         If ModC = 0 Then ModC = B
     End Function
