@@ -3,7 +3,7 @@ Imports System.Text
 Imports System.Security.Cryptography
 Public Class AES
 
-    Private Key As RijndaelManaged
+    Private Rijndael As RijndaelManaged
 
     Private Function TruncateHash(ByVal key As String, ByVal length As Integer) As Byte()
         Dim sha1 As New SHA1CryptoServiceProvider
@@ -17,9 +17,9 @@ Public Class AES
 
     Sub New(ByVal Key As String)
 
-        Me.Key = New RijndaelManaged()
-        Me.Key.Key = TruncateHash(Key, Me.Key.KeySize \ 8)
-        Me.Key.IV = TruncateHash("", Me.Key.BlockSize \ 8)
+        Me.Rijndael = New RijndaelManaged()
+        Me.Rijndael.Key = TruncateHash(Key, Me.Rijndael.KeySize \ 8)
+        Me.Rijndael.IV = TruncateHash("", Me.Rijndael.BlockSize \ 8)
 
     End Sub
 
@@ -29,7 +29,7 @@ Public Class AES
             Dim plaintextBytes() As Byte = Encoding.Unicode.GetBytes(PlainText)
 
             Dim ms As New MemoryStream()
-            Dim encStream As New CryptoStream(ms, Key.CreateEncryptor(), CryptoStreamMode.Write)
+            Dim encStream As New CryptoStream(ms, Rijndael.CreateEncryptor(), CryptoStreamMode.Write)
             encStream.Write(plaintextBytes, 0, plaintextBytes.Length)
             encStream.FlushFinalBlock()
 
@@ -42,13 +42,13 @@ Public Class AES
     Public Function Decrypt(ByVal EncryptedText As String) As String
 
         Try
-            Dim plaintextBytes() As Byte = Convert.FromBase64String(EncryptedText)
+            Dim encryptedBytes() As Byte = Convert.FromBase64String(EncryptedText)
 
             Dim ms As New MemoryStream()
-            Dim encStream As New CryptoStream(ms, Key.CreateDecryptor(), CryptoStreamMode.Write)
+            Dim decStream As New CryptoStream(ms, Rijndael.CreateDecryptor(), CryptoStreamMode.Write)
 
-            encStream.Write(plaintextBytes, 0, plaintextBytes.Length)
-            encStream.FlushFinalBlock()
+            decStream.Write(encryptedBytes, 0, encryptedBytes.Length)
+            decStream.FlushFinalBlock()
 
             Return Encoding.Unicode.GetString(ms.ToArray)
         Catch ex As Exception

@@ -3,7 +3,7 @@ Imports System.Text
 Imports System.Security.Cryptography
 Public Class DES
 
-    Private Key As DESCryptoServiceProvider
+    Private Des As DESCryptoServiceProvider
 
     Private Function TruncateHash(ByVal key As String, ByVal length As Integer) As Byte()
         Dim sha1 As New SHA1CryptoServiceProvider
@@ -17,9 +17,9 @@ Public Class DES
 
     Sub New(ByVal Key As String)
 
-        Me.Key = New DESCryptoServiceProvider()
-        Me.Key.Key = TruncateHash(Key, Me.Key.KeySize \ 8)
-        Me.Key.IV = TruncateHash("", Me.Key.BlockSize \ 8)
+        Me.Des = New DESCryptoServiceProvider()
+        Me.Des.Key = TruncateHash(Key, Me.Des.KeySize \ 8)
+        Me.Des.IV = TruncateHash("", Me.Des.BlockSize \ 8)
 
     End Sub
 
@@ -29,7 +29,7 @@ Public Class DES
             Dim plaintextBytes() As Byte = Encoding.Unicode.GetBytes(PlainText)
 
             Dim ms As New MemoryStream()
-            Dim encStream As New CryptoStream(ms, Key.CreateEncryptor(), CryptoStreamMode.Write)
+            Dim encStream As New CryptoStream(ms, Des.CreateEncryptor(), CryptoStreamMode.Write)
             encStream.Write(plaintextBytes, 0, plaintextBytes.Length)
             encStream.FlushFinalBlock()
 
@@ -42,13 +42,13 @@ Public Class DES
     Public Function Decrypt(ByVal EncryptedText As String) As String
 
         Try
-            Dim plaintextBytes() As Byte = Convert.FromBase64String(EncryptedText)
+            Dim encryptedBytes() As Byte = Convert.FromBase64String(EncryptedText)
 
             Dim ms As New MemoryStream()
-            Dim encStream As New CryptoStream(ms, Key.CreateDecryptor(), CryptoStreamMode.Write)
+            Dim decStream As New CryptoStream(ms, Des.CreateDecryptor(), CryptoStreamMode.Write)
 
-            encStream.Write(plaintextBytes, 0, plaintextBytes.Length)
-            encStream.FlushFinalBlock()
+            decStream.Write(encryptedBytes, 0, encryptedBytes.Length)
+            decStream.FlushFinalBlock()
 
             Return Encoding.Unicode.GetString(ms.ToArray)
         Catch ex As Exception

@@ -42,13 +42,13 @@ Public Class TripleDES
     Public Function Decrypt(ByVal EncryptedText As String) As String
 
         Try
-            Dim plaintextBytes() As Byte = Convert.FromBase64String(EncryptedText)
+            Dim encryptedBytes() As Byte = Convert.FromBase64String(EncryptedText)
 
             Dim ms As New MemoryStream()
-            Dim encStream As New CryptoStream(ms, Me.TripleDes.CreateDecryptor(), CryptoStreamMode.Write)
+            Dim decStream As New CryptoStream(ms, Me.TripleDes.CreateDecryptor(), CryptoStreamMode.Write)
 
-            encStream.Write(plaintextBytes, 0, plaintextBytes.Length)
-            encStream.FlushFinalBlock()
+            decStream.Write(encryptedBytes, 0, encryptedBytes.Length)
+            decStream.FlushFinalBlock()
 
             Return Encoding.Unicode.GetString(ms.ToArray)
         Catch ex As Exception
