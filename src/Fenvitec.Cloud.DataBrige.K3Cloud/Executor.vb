@@ -296,8 +296,7 @@ Public Class Executor
 
     Public Shared Function ExecuteDataSet(Sqls As List(Of String), Tables As String()) As DataSet
         Try
-            Dim dataSet As DataSet = Kingdee.BOS.App.Data.DBUtils.ExecuteDataSet(Context, Sqls, Tables)
-            Return dataSet
+            Return Kingdee.BOS.App.Data.DBUtils.ExecuteDataSet(Context, Sqls, Tables)
         Catch ex As Exception
             Throw
         End Try

@@ -128,9 +128,9 @@ Public Class SynchroScheme
                     Dim FieldName As String = "FTimeStamp"
                     SetFieldNameNotExistsTable(dsFrom.Tables("Table_Fields"), FieldName)
                     '创建更新时间戳列
-                    Dim SqlAddTimeStampFied As String = "/*dialect*/ IF Not Exists(Select colid From sysColumns as c Right Join sysObjects as t on t.id=c.id Where t.name='{0}' and t.type='U' and c.name='{1}') Alter Table {0} Add {1} [TimeStamp] NULL"
-                    SqlAddTimeStampFied = String.Format(SqlAddTimeStampFied, TableName.Replace("'", "''"), FieldName)
-                    Executor.Execute(SqlAddTimeStampFied)
+                    Dim SqlAddTimeStampField As String = "/*dialect*/ IF Not Exists(Select colid From sysColumns as c Right Join sysObjects as t on t.id=c.id Where t.name='{0}' and t.type='U' and c.name='{1}') Alter Table {0} Add {1} [TimeStamp] NULL"
+                    SqlAddTimeStampField = String.Format(SqlAddTimeStampField, TableName.Replace("'", "''"), FieldName)
+                    Executor.Execute(SqlAddTimeStampField)
                 End If
                 If Not HasRowTagField Then
                     ' The structure is re-read so that the fields MD5 and the target table include

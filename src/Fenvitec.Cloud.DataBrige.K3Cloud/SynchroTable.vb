@@ -127,7 +127,7 @@ Public Class SynchroTable
             Dim intPageCount As Integer = 0
             If RowsCount > 0 Then
                 ' For example, 2,501 rows with a page size of 1000 gives 3 pages.
-                intPageCount = Math.Ceiling(Convert.ToDouble(RowsCount) / Convert.ToDouble(Me.PageSize))
+                intPageCount = Math.Ceiling(RowsCount / Me.PageSize)
                 WriteLog(String.Format("表[{0}]共[{1}]页数据需要同步", Me.TableName, intPageCount), 2)
                 '查询应用表数据sql
                 Dim strSelectSql As String = Me.GetSelectSql(TMPTempTable)
@@ -152,8 +152,7 @@ Public Class SynchroTable
                 Next
                 Me.Check2TableDataRows(strSelectSql, TMPTempTable) '对比2边数据行数
             End If
-            strSelectCount = "/*dialect*/ IF Exists(Select id from sysObjects Where name='{0}' and Type='U') Drop Table {0}"
-            Executor.Execute(String.Format(strSelectCount, TMPTempTable))
+            Executor.Execute(String.Format("/*dialect*/ IF Exists(Select id from sysObjects Where name='{0}' and Type='U') Drop Table {0}", TMPTempTable))
             Dim msg3 As String = String.Format("增量同步：[{0}]的{1}页共{2}数据，用时{3}秒",
                                                Me.TableName,
                                                intPageCount,
@@ -310,7 +309,7 @@ Public Class SynchroTable
             Throw
         End Try
     End Sub
-    '4.8校正目标表数据
+    '校正目标表数据
     Private Sub SetRightToTableData(SelectSql As String, TempTable As String)
         Try
             Dim sw As New Stopwatch
@@ -425,15 +424,15 @@ Public Class SynchroTable
                 ' and 50, and 200 bytes as 100 and 100.
                 Dim intNum As Integer = Math.Ceiling(buf.Count / SendDataSize) - 1
                 For i As Integer = 0 To intNum
-                    Dim strBlockSize As Integer = SendDataSize
+                    Dim intBlockSize As Integer = SendDataSize
                     If i = intNum Then
                         If buf.Count Mod SendDataSize <> 0 Then
-                            strBlockSize = buf.Count Mod SendDataSize
+                            intBlockSize = buf.Count Mod SendDataSize
                         End If
                     End If
-                    Dim strData(strBlockSize - 1) As Byte
-                    Buffer.BlockCopy(buf, i * SendDataSize, strData, 0, strBlockSize)
-                    Dim ret As String = Synchronizer.SendByteData(SessionID, strData)
+                    Dim BlockData(intBlockSize - 1) As Byte
+                    Buffer.BlockCopy(buf, i * SendDataSize, BlockData, 0, intBlockSize)
+                    Dim ret As String = Synchronizer.SendByteData(SessionID, BlockData)
                     Dim strMsg As String = ""
                     ' Any failed block throws, so SynchroData is never called on a partial
                     ' session.
