@@ -152,7 +152,7 @@ Public Class SynchroTable
                 Next
                 Me.Check2TableDataRows(strSelectSql, TMPTempTable) '对比2边数据行数
             End If
-            Executor.Execute(String.Format("/*dialect*/ IF Exists(Select id from sysObjects Where name='{0}' and Type='U') Drop Table {0}", TMPTempTable))
+            Me.DropTempTable(TMPTempTable)
             Dim msg3 As String = String.Format("增量同步：[{0}]的{1}页共{2}数据，用时{3}秒",
                                                Me.TableName,
                                                intPageCount,
@@ -162,7 +162,7 @@ Public Class SynchroTable
             WriteLog(msg3, 3)
         Catch ex As Exception
             '出错时同样删除临时表
-            Executor.Execute(String.Format("/*dialect*/ IF Exists(Select id from sysObjects Where name='{0}' and Type='U') Drop Table {0}", TMPTempTable))
+            Me.DropTempTable(TMPTempTable)
             Throw
         End Try
     End Sub
@@ -362,7 +362,7 @@ Public Class SynchroTable
                         ' rows.
                         strSelect = strSelect.Replace(TempTable, strTempTable)
                         dsData = Executor.ExecuteDataSet(strSelect)
-                        Executor.Execute(String.Format("/*dialect*/ IF Exists(Select id from sysObjects Where name='{0}' and Type='U') Drop Table {0}", strTempTable))
+                        Me.DropTempTable(strTempTable)
                         If dsData.Tables(0).Rows.Count > 0 Then
                             DataSessionID = Guid.NewGuid.ToString
                             Me.SendByteData(DataSessionID, dsData)
@@ -609,6 +609,10 @@ Public Class SynchroTable
         Catch ex As Exception
             Throw
         End Try
+    End Sub
+    '删除临时表
+    Private Sub DropTempTable(TempTable As String)
+        Executor.Execute(String.Format("/*dialect*/ IF Exists(Select id from sysObjects Where name='{0}' and Type='U') Drop Table {0}", TempTable))
     End Sub
     '字段名作为SQL标识符引用
     Private Shared Function QuoteName(name As String) As String
